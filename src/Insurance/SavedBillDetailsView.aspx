@@ -1,4 +1,4 @@
-<%@ Page Language="VB" AutoEventWireup="false" CodeFile="SavedBillDetailsView.aspx.vb" Inherits="NS_DischargeRequest" %>
+<%@ Page Language="VB" AutoEventWireup="false" CodeBehind="SavedBillDetailsView.aspx.vb" Inherits="NS_DischargeRequest" %>
 
 <html>
 <head>
