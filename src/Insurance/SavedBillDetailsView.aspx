@@ -3,8 +3,8 @@
 <html>
 <head>
    
-<%= Request("Pt_No") %>' + '&IpNo=' + '<%= Request("IpNo") %>' + '&DoCode=' + '<%= Request("DoCode") %>' + '&AdmitDate=' + '<%= Request("DoCode") %>
-    </script>
+    <script type="text/javascript" src="/javascript/jquery/jquery.min.js"></script>
+    <script type="text/javascript" src="../js/SavedBillDetailsView.js"></script>
 </head>
 
 <body>
@@ -12,6 +12,7 @@
     <form id="DischargeRequest" runat="server">
     <asp:ScriptManager ID="ScriptManager1" runat="server">
     </asp:ScriptManager>
+    <div id="divMessage"></div>
         <asp:UpdateProgress ID="divLoadMessage" runat="server">
             <ProgressTemplate>
                 <div class="divLoadStatus">
