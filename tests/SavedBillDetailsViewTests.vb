@@ -44,6 +44,7 @@ Public Class SavedBillDetailsViewTests
         Dim before As String() = Line(2)
         Dim answer As String = Save(2, "12x", "1", "Not stored")
         Assert.DoesNotContain("saved successfully", answer)
+        Assert.Contains("ShowError('Error','Data not saved.');", answer)
         Assert.Equal(before, Line(2))
         Assert.Contains("Method : grdBatch_RowCommand , Exception: ", File.ReadAllText(Path.Combine(Environment.GetEnvironmentVariable("SITE_DIR"), "App_Data", "error.log")))
     End Sub

@@ -90,8 +90,9 @@ Public Class NS_DischargeRequest
             End If
         Catch ex As Exception
             Dim objError As GenFunction = New GenFunction
-            ' Errors are only logged, so the user gets no message.
+            ' Errors are logged, and the user is told that the bill could not be loaded.
             objError.AddToLogFile("Method : " & MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            RunScript("ShowError('Error','Data could not be loaded.');", True)
         End Try
     End Sub
     ''<summary>
@@ -144,7 +145,7 @@ Public Class NS_DischargeRequest
                 RejectText = CType(grdBatch.Rows(Index).FindControl("txtReject"), TextBox)
                 TextRemarks = CType(grdBatch.Rows(Index).FindControl("txtRemarks"), TextBox)
                 ' A blank box counts as zero. Text that is not a number throws, and the Catch
-                ' below only logs it.
+                ' below logs it and tells the user that nothing was saved.
                 objRecieptDetailsDto.NetAmount = Double.Parse(IIf(PaidText.Text = "", 0, PaidText.Text))
                 objRecieptDetailsDto.RejectedAmount = Double.Parse(IIf(RejectText.Text = "", 0, RejectText.Text))
                 objRecieptDetailsDto.Remarks = TextRemarks.Text
@@ -167,6 +168,7 @@ Public Class NS_DischargeRequest
         Catch ex As Exception
             Dim objError As GenFunction = New GenFunction
             objError.AddToLogFile("Method : " & MethodBase.GetCurrentMethod.Name & " , Exception: " & ex.Message & " Exception Path : " & System.Web.HttpContext.Current.Request.RawUrl, ex, "", "")
+            objError.RunScript(Me, "ShowError('Error','Data not saved.');", False)
         End Try
     End Sub
     '<summary>

@@ -1,6 +1,6 @@
 // Client functions of SavedBillDetailsView.aspx.
 
-// Shows a message in #divMessage, marked with its type (Warning, Info) as its class.
+// Shows a message in #divMessage, marked with its type (Warning, Info, Error) as its class.
 function ShowError(type, message) {
     $('#divMessage').attr('class', type).text(message).show();
 }
