@@ -40,7 +40,7 @@ Public Class NS_DischargeRequest
             ' Only the first hospital record is used, and its decimal count is passed to the
             ' client through hfDecimalCount.
             objhosDto = objhosBll.Retrieve(New Criteria)(0)
-            hfDecimalCount.Value = Convert.ToDecimal(objhosDto.HospitalDecimal)
+            hfDecimalCount.Value = objhosDto.HospitalDecimal
         End If
 
         Dim objGenFunction As GenFunction = New GenFunction
@@ -105,7 +105,7 @@ Public Class NS_DischargeRequest
         ' The key joins the current second with a random number, so several blocks registered in
         ' one request get different keys. A block whose key is already registered would be
         ' skipped.
-        ScriptManager.RegisterClientScriptBlock(DirectCast(Me, Page), [GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(1500)), Script, True)
+        ScriptManager.RegisterClientScriptBlock(Me, [GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(1500)), Script, True)
     End Sub
     '<summary>
     '': Common Client Side message div Showing Function 
@@ -123,7 +123,7 @@ Public Class NS_DischargeRequest
             End If
         End If
 
-        ScriptManager.RegisterClientScriptBlock(DirectCast(Me, Page), [GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(500)), sScript, True)
+        ScriptManager.RegisterClientScriptBlock(Me, [GetType](), DateTime.Now.ToString("yyyyMMddHHmmss") + CStr(Rnd(500)), sScript, True)
     End Sub
     '<summary>
     '': Save the Edited Value
