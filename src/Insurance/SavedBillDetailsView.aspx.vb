@@ -59,8 +59,6 @@ Public Class NS_DischargeRequest
         Try
             Dim objInsuranceBLL As New InsuranceBLL
             Dim BatchTable As New DataTable
-            Dim ChargesAddTable As New DataTable
-            Dim objGenFunc As New GenFunction
             ' The header labels come from the first row only. Each one is left blank when its
             ' column is DBNull.
             BatchTable = objInsuranceBLL.GetRecieptsbyBillNo(Request("BillSlNo"), Request("Module"))
